@@ -1,0 +1,9 @@
+/*
+ * Declares an internal class with no members or behaviour.
+ */
+namespace Crosshair.Dump
+{
+	internal class AlphaForm_Dump
+	{
+	}
+}
