@@ -4,6 +4,8 @@
  * the environment variable AVICAP_DEVICES, separated by ';' (one default device when it is unset).
  * A capture window is only a handle. Mono loads this library through the dllmap in
  * stubs/avicap32.config, which App.vbproj makes B's App.exe.config.
+ * A device name fills the caller's buffer padded with spaces, without a NUL inside cbName: Mono
+ * hands the whole buffer back to the String that Form1 passed and trims only the spaces.
  */
 #include <stdlib.h>
 #include <string.h>
@@ -42,6 +44,8 @@ int capGetDriverDescriptionA(short wDriver, char *lpszName, int cbName, char *lp
 {
     if (!device_name(wDriver, lpszName, cbName))
         return 0;
+    size_t length = strlen(lpszName);
+    memset(lpszName + length, ' ', cbName - length);
     strncpy(lpszVer, "1.0", cbVer);
     return 1;
 }

@@ -1,0 +1,213 @@
+using System.Diagnostics;
+using System.Globalization;
+using System.Reflection;
+using System.Windows.Forms;
+using Crosshair;
+using Crosshair.Helpers;
+using Microsoft.Win32;
+using Xunit;
+
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
+namespace Crosshair.Tests
+{
+    // Each test starts CrosshairForm the way Program.Main does, on an empty CrosshairV2 key.
+    public class CrosshairFormTests : IDisposable
+    {
+        private const string RunKey = "SOFTWARE\\Microsoft\\Windows\\CurrentVersion\\Run";
+
+        public CrosshairFormTests()
+        {
+            Registry.CurrentUser.DeleteSubKeyTree(RegistryHelper.AppName, false);
+            Registry.CurrentUser.CreateSubKey(RunKey)!.Close();
+            typeof(SteamHelper).GetField("appData", BindingFlags.NonPublic | BindingFlags.Static)!.SetValue(null, null);
+            File.Delete(AppConst.SpecialEventImagePath);
+            Environment.SetEnvironmentVariable("SteamAppId", null);
+        }
+
+        public void Dispose()
+        {
+            foreach (var form in Application.OpenForms.Cast<Form>().ToList())
+            {
+                form.Dispose();
+            }
+            File.Delete(AppConst.SpecialEventImagePath);
+            Environment.SetEnvironmentVariable("SteamAppId", null);
+        }
+
+        private static T Field<T>(object owner, string name) =>
+            (T)owner.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Instance)!.GetValue(owner);
+
+        private static bool IsOpen<T>() => Application.OpenForms.OfType<T>().Any();
+
+        // Acts on the first open form of type T once a modal loop shows it.
+        private static void WhenShown<T>(Action<T> action) where T : Form
+        {
+            var timer = new System.Windows.Forms.Timer { Interval = 100 };
+            timer.Tick += (sender, e) =>
+            {
+                var form = Application.OpenForms.OfType<T>().FirstOrDefault();
+                if (form != null && form.Visible)
+                {
+                    timer.Dispose();
+                    action(form);
+                }
+            };
+            timer.Start();
+        }
+
+        private static CrosshairForm StartAfterOnboarding()
+        {
+            RegistryHelper.SetValue(RegistryHelper.OnboardingCompleted, "1");
+            RegistryHelper.SetValue(RegistryHelper.Language, "en-US");
+            return new CrosshairForm();
+        }
+
+        private static string MenuText(CrosshairForm form) =>
+            Field<MenuItem>(Field<CrosshairMainMenu>(form, "_Menu"), "menuItem2_color").TextOfDescription;
+
+        [Fact]
+        public void FirstRunWizardStoresTheLanguageAndTheFlagAndSkipsTheAd()
+        {
+            WhenShown<OnboardingWizard>(wizard =>
+            {
+                Field<ListBox>(wizard, "listLanguages").SelectedIndex = LocalizationHelper.Languages().FindIndex(c => c.Name == "de-DE");
+                Field<Button>(wizard, "buttonFinish").PerformClick();
+            });
+
+            var form = new CrosshairForm();
+
+            Assert.Equal("de-DE", RegistryHelper.GetValue(RegistryHelper.Language));
+            Assert.Equal("1", RegistryHelper.GetValue(RegistryHelper.OnboardingCompleted));
+            Assert.Equal("Farbe ändern", MenuText(form));
+            Assert.False(IsOpen<ScreenshotAd>());
+        }
+
+        [Fact]
+        public void ClosingTheWizardLeavesOnboardingUndoneAndShowsTheAd()
+        {
+            WhenShown<OnboardingWizard>(wizard => wizard.Close());
+
+            new CrosshairForm();
+
+            Assert.Null(RegistryHelper.GetValue(RegistryHelper.OnboardingCompleted));
+            Assert.True(IsOpen<ScreenshotAd>());
+        }
+
+        [Fact]
+        public void StoredLanguageWithoutTheFlagCompletesOnboardingWithoutTheWizard()
+        {
+            RegistryHelper.SetValue(RegistryHelper.Language, "de-DE");
+
+            var form = new CrosshairForm();
+
+            Assert.Equal("1", RegistryHelper.GetValue(RegistryHelper.OnboardingCompleted));
+            Assert.Equal("Farbe ändern", MenuText(form));
+        }
+
+        [Fact]
+        public void F6LanguagePickRelabelsTheMenus()
+        {
+            var form = StartAfterOnboarding();
+            Assert.Equal("Change Color", MenuText(form));
+            WhenShown<LanguageSelector>(selector =>
+                Field<FlowLayoutPanel>(selector, "panelLanguages").Controls.OfType<Button>()
+                    .Single(b => ((CultureInfo)b.Tag).Name == "de-DE").PerformClick());
+
+            form.gHook_KeyDown(this, new KeyEventArgs(Keys.F6));
+
+            Assert.Equal("de-DE", RegistryHelper.GetValue(RegistryHelper.Language));
+            Assert.Equal("Farbe ändern", MenuText(form));
+        }
+
+        [Fact]
+        public void SpecialEventFileShowsTheSpecialEvent()
+        {
+            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../src/Resources/LogoV2.png"), AppConst.SpecialEventImagePath);
+
+            StartAfterOnboarding();
+
+            Assert.True(IsOpen<SpecialEvent>());
+            Assert.False(IsOpen<ScreenshotAd>());
+        }
+
+        [Fact]
+        public void NoAppDetailsShowsTheAdEveryTime()
+        {
+            StartAfterOnboarding();
+
+            Assert.True(IsOpen<ScreenshotAd>());
+            Assert.Null(RegistryHelper.GetValue(RegistryHelper.ProsightAdLastShow));
+        }
+
+        [Fact]
+        public void InstalledProductShowsNoPromotion()
+        {
+            RegistryHelper.SetValue("IS_PROSIGHT_INSTALLED", "1");
+
+            StartAfterOnboarding();
+
+            Assert.False(IsOpen<ScreenshotAd>());
+        }
+
+        [Fact]
+        public void DiscountFromTheStoreApiShowsTheAdOnceADay()
+        {
+            var port = 8190;
+            using var api = Process.Start(new ProcessStartInfo("python3", $"../../../../../stubs/steam_api.py {port}") { UseShellExecute = false });
+            try
+            {
+                Environment.SetEnvironmentVariable("STEAM_API_URL", $"http://127.0.0.1:{port}/api/");
+                Environment.SetEnvironmentVariable("SteamAppId", "1366800");
+                Thread.Sleep(1000);
+
+                StartAfterOnboarding();
+                Assert.True(IsOpen<ScreenshotAd>());
+                Assert.NotNull(RegistryHelper.GetValue(RegistryHelper.ProsightAdLastShow));
+                Dispose();
+
+                StartAfterOnboarding();
+                Assert.False(IsOpen<ScreenshotAd>());
+            }
+            finally
+            {
+                api.Kill();
+            }
+        }
+
+        [Fact]
+        public void ShapeColourAndSizeKeysActOnlyWhileTheMenuIsOpen()
+        {
+            var form = StartAfterOnboarding();
+            var bitmaps = Field<List<List<System.Drawing.Bitmap>>>(form, "_CrosshairColor");
+
+            form.gHook_KeyDown(this, new KeyEventArgs(Keys.X));
+            form.gHook_KeyDown(this, new KeyEventArgs(Keys.Z));
+            form.gHook_KeyDown(this, new KeyEventArgs(Keys.C));
+            Assert.Same(bitmaps[1][1], form.BlendedBackground);
+            Assert.Equal(new System.Drawing.Size(18, 18), form.Size);
+
+            form.gHook_KeyDown(this, new KeyEventArgs(Keys.F2));
+            form.gHook_KeyDown(this, new KeyEventArgs(Keys.Z));
+            Assert.Same(bitmaps[1][1], form.BlendedBackground);
+        }
+
+        [Fact]
+        public void F8TurnsAutorunOnThenOff()
+        {
+            var form = StartAfterOnboarding();
+
+            form.gHook_KeyDown(this, new KeyEventArgs(Keys.F8));
+            using (var key = Registry.CurrentUser.OpenSubKey(RunKey))
+            {
+                Assert.Equal(Application.ExecutablePath, key!.GetValue(RegistryHelper.AppName));
+            }
+
+            form.gHook_KeyDown(this, new KeyEventArgs(Keys.F8));
+            using (var key = Registry.CurrentUser.OpenSubKey(RunKey))
+            {
+                Assert.Null(key!.GetValue(RegistryHelper.AppName));
+            }
+        }
+    }
+}
