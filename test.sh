@@ -1,0 +1,26 @@
+#!/bin/bash
+# Builds both programs and runs both test projects under Mono, on a new Xvfb display when none
+# is set; ends with the line "N passed, N failed".
+cd "$(dirname "$0")"
+if [ -z "$DISPLAY" ]; then
+    Xvfb :98 -screen 0 1280x800x24 >/dev/null 2>&1 &
+    trap "kill $! 2>/dev/null" EXIT
+    export DISPLAY=:98
+    sleep 1
+fi
+mkdir -p ~/.mono/registry/CurrentUser/software/microsoft/windows/currentversion/run
+gcc -shared -fPIC -o stubs/libavicap32.so stubs/avicap32.c || exit 1
+export LD_LIBRARY_PATH="$PWD/stubs"
+passed=0 failed=0 status=0
+for project in tests/Crosshair.Tests tests/App.Tests; do
+    output=$(dotnet test "$project" 2>&1)
+    code=$?
+    echo "$output"
+    line=$(echo "$output" | grep -E '(Passed|Failed)! +- Failed:' | tail -1)
+    [ -n "$line" ] || { failed=$((failed + 1)); status=1; continue; }
+    failed=$((failed + $(echo "$line" | sed -E 's/.*Failed: +([0-9]+).*/\1/')))
+    passed=$((passed + $(echo "$line" | sed -E 's/.*Passed: +([0-9]+).*/\1/')))
+    [ $code -eq 0 ] || status=1
+done
+echo "$passed passed, $failed failed"
+exit $status
