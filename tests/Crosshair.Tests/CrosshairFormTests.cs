@@ -120,6 +120,18 @@ namespace Crosshair.Tests
             Assert.Equal("Farbe ändern", MenuText(form));
         }
 
+        // The tray icon's text must stay under 64 characters in each language, or the start fails.
+        [Fact]
+        public void StartsInEachOfferedLanguage()
+        {
+            RegistryHelper.SetValue(RegistryHelper.OnboardingCompleted, "1");
+            foreach (var culture in LocalizationHelper.Languages())
+            {
+                RegistryHelper.SetValue(RegistryHelper.Language, culture.Name);
+                new CrosshairForm().Dispose();
+            }
+        }
+
         [Fact]
         public void SpecialEventFileShowsTheSpecialEvent()
         {
