@@ -8,7 +8,9 @@ if [ -z "$DISPLAY" ]; then
     export DISPLAY=:98
     sleep 1
 fi
-mkdir -p ~/.mono/registry/CurrentUser/software/microsoft/windows/currentversion/run
+# The tests empty A's registry key: they get a registry of their own, with the Run key Windows has.
+export MONO_REGISTRY_PATH=$(mktemp -d)
+mkdir -p "$MONO_REGISTRY_PATH"/CurrentUser/software/microsoft/windows/currentversion/run
 gcc -shared -fPIC -o stubs/libavicap32.so stubs/avicap32.c || exit 1
 export LD_LIBRARY_PATH="$PWD/stubs"
 passed=0 failed=0 status=0
