@@ -14,6 +14,9 @@ Namespace My
         <Global.System.Diagnostics.DebuggerStepThrough()> _
         Protected Overrides Sub OnCreateMainForm()
             Me.MainForm = Global.Crosshair.Form1
+            ' Mono never re-enables the window of a main form whose handle is first made while the form
+            ' is disabled, as Form1_Load leaves it; made here first, it takes input once a device is picked.
+            Dim handle As IntPtr = Me.MainForm.Handle
         End Sub
     End Class
 End Namespace
