@@ -13,10 +13,11 @@ a)
     [ -f src/bin/Crosshair/Debug/net48/Crosshair.exe ] || dotnet build -v q src/Crosshair.csproj
     # Windows always has the Run key that StartupManager opens; Mono's registry lacks it.
     mkdir -p ~/.mono/registry/CurrentUser/software/microsoft/windows/currentversion/run
+    gcc -shared -fPIC -o stubs/libshellexec.so stubs/shellexec.c -ldl
     export PATH="$PWD/stubs:$PATH" XDG_OPEN_LOG="${XDG_OPEN_LOG:-/tmp/crosshair-store-links.log}"
     export STEAM_API_URL="${STEAM_API_URL:-http://127.0.0.1:8088/api/}"
     python3 stubs/steam_api.py 8088 >/dev/null 2>&1 &
-    exec mono src/bin/Crosshair/Debug/net48/Crosshair.exe
+    LD_PRELOAD="$PWD/stubs/libshellexec.so" exec mono src/bin/Crosshair/Debug/net48/Crosshair.exe
     ;;
 b)
     [ -f src/bin/App/Debug/net48/App.exe ] || dotnet build -v q src/App.vbproj

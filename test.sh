@@ -12,7 +12,8 @@ fi
 export MONO_REGISTRY_PATH=$(mktemp -d)
 mkdir -p "$MONO_REGISTRY_PATH"/CurrentUser/software/microsoft/windows/currentversion/run
 gcc -shared -fPIC -o stubs/libavicap32.so stubs/avicap32.c || exit 1
-export LD_LIBRARY_PATH="$PWD/stubs"
+gcc -shared -fPIC -o stubs/libshellexec.so stubs/shellexec.c -ldl || exit 1
+export LD_LIBRARY_PATH="$PWD/stubs" LD_PRELOAD="$PWD/stubs/libshellexec.so" PATH="$PWD/stubs:$PATH"
 passed=0 failed=0 status=0
 for project in tests/Crosshair.Tests tests/App.Tests; do
     output=$(dotnet test "$project" 2>&1)

@@ -187,6 +187,32 @@ namespace Crosshair.Tests
             }
         }
 
+        [Theory]
+        [InlineData("SteamAppId", "steam://openurl/https://store.steampowered.com/app/1366800/Crosshair_X/?utm_source=crosshairv2&utm_campaign=menu_click")]
+        [InlineData("EpicGamesAppId", "com.epicgames.launcher://store/product/crosshair-x-5d70eb")]
+        [InlineData("NoStoreAppId", "ms-windows-store://pdp/?ProductId=9p8prdd1zm6l&cid=cv2app&cid=crosshairv2_menu_click")]
+        public void F9OpensTheStoreLinkOfTheInstallSource(string storeVariable, string link)
+        {
+            var log = Path.GetTempFileName();
+            Environment.SetEnvironmentVariable("XDG_OPEN_LOG", log);
+            Environment.SetEnvironmentVariable("STEAM_API_URL", "http://127.0.0.1:9/api/");
+            Environment.SetEnvironmentVariable(storeVariable, "1366800");
+            try
+            {
+                StartAfterOnboarding().gHook_KeyDown(this, new KeyEventArgs(Keys.F9));
+                for (var i = 0; i < 50 && File.ReadAllText(log) == ""; i++)
+                {
+                    Thread.Sleep(100);
+                }
+                Assert.Equal(link + "\n", File.ReadAllText(log));
+            }
+            finally
+            {
+                Environment.SetEnvironmentVariable(storeVariable, null);
+                File.Delete(log);
+            }
+        }
+
         [Fact]
         public void ShapeColourAndSizeKeysActOnlyWhileTheMenuIsOpen()
         {
