@@ -1,9 +1,10 @@
 #!/bin/bash
-# Builds both programs and runs both test projects under Mono, on a new Xvfb display when none
-# is set; ends with the line "N passed, N failed".
+# Builds both programs and runs both test projects under Mono, on a new Xvfb display of two
+# screens of different sizes (so that F7 has another one) when none is set; ends with the line
+# "N passed, N failed".
 cd "$(dirname "$0")"
 if [ -z "$DISPLAY" ]; then
-    Xvfb :98 -screen 0 1280x800x24 >/dev/null 2>&1 &
+    Xvfb :98 -noreset +xinerama -screen 0 1280x800x24 -screen 1 1024x768x24 >/dev/null 2>&1 &
     trap "kill $! 2>/dev/null" EXIT
     export DISPLAY=:98
     sleep 1

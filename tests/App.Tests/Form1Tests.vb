@@ -47,6 +47,22 @@ Public Class Form1Tests
         owner.GetType().GetMethod(name, Flags).Invoke(owner, args)
     End Sub
 
+    Private Function Position() As Integer()
+        Return {Member(form, "cur_x"), Member(form, "cur_y")}
+    End Function
+
+    ' Picks the first device and stops Timer1, which finds no frame on Mono's clipboard.
+    Private Sub StartPreview()
+        Member(DefaultForm("Form2"), "btnSelect").PerformClick()
+        Member(form, "Timer1").Enabled = False
+    End Sub
+
+    Private Sub Click(ParamArray names() As String)
+        For Each name In names
+            Member(form, name).PerformClick()
+        Next
+    End Sub
+
     <Fact>
     Public Sub DevicePickerListsTheStandInDevices()
         Dim picker = DefaultForm("Form2")
@@ -124,10 +140,67 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
+    Public Sub MarkIsDrawnAroundItsPositionAndAroundTheZoomCentre()
+        SetField(form, "cur_x", 100)
+        SetField(form, "cur_y", 200)
+        SetField(form, "cur_s", 40)
+        SetField(form, "cur_w", 3)
+        SetField(form, "zoomPercent", 300)
+        Member(form, "ColorBox").SelectedIndex = 4
+        Member(form, "shapeBox").SelectedIndex = 1
+        ' A plain frame in both views, as Timer1_Tick sets them before it draws the marks.
+        Dim frame As New Bitmap(640, 480)
+        Graphics.FromImage(frame).Clear(Color.White)
+        Member(form, "picNormal").Image = frame
+        Member(form, "picZoom").Image = New Bitmap(frame)
+
+        Invoke(form, "DrawCrosshair", "normal")
+        Invoke(form, "DrawCrosshair", "zoom")
+
+        ' Points on the horizontal line, the vertical line, the rectangle's corner and inside it.
+        Dim picture As Bitmap = Member(form, "picNormal").Image
+        Dim zoom As Bitmap = Member(form, "picZoom").Image
+        Dim marked = {Color.Blue.ToArgb(), Color.Blue.ToArgb(), Color.Blue.ToArgb(), Color.White.ToArgb()}
+        Assert.Equal(marked, {picture.GetPixel(81, 200), picture.GetPixel(100, 181), picture.GetPixel(84, 184), picture.GetPixel(92, 192)}.Select(Function(c) c.ToArgb()).ToArray())
+        Assert.Equal(marked, {zoom.GetPixel(41, 100), zoom.GetPixel(100, 41), zoom.GetPixel(52, 52), zoom.GetPixel(84, 184)}.Select(Function(c) c.ToArgb()).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub MoveButtonsTrackBarsAndADragSetTheMark()
+        StartPreview()
+        Click("Button3", "Button5")
+        Assert.Equal({319, 239}, Position())
+        Click("Button7", "Button4", "Button6")
+        Assert.Equal({321, 241}, Position())
+
+        For Each bar In {"TrackBar1", "TrackBar2", "TrackBar4", "TrackBar3"}.Zip({50, 40, 4, 300}, Function(n, v) Tuple.Create(Member(form, n), v))
+            bar.Item1.Value = bar.Item2
+            Invoke(bar.Item1, "OnScroll", EventArgs.Empty)
+        Next
+        Assert.Equal({50, 40, 4, 300}, {"cur_s", "cur_e", "cur_w", "zoomPercent"}.Select(Function(n) CInt(Member(form, n))).ToArray())
+        Assert.Equal({"50px", "40%", "4px", "Zoom 300%"}, {"labSize", "labHeight", "labThick", "ZoomBox"}.Select(Function(n) CStr(Member(form, n).Text)).ToArray())
+
+        ' The handlers read the pointer's own position; only a held button lets a move set it.
+        Dim pic As PictureBox = Member(form, "picNormal")
+        Dim args As New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)
+        Cursor.Position = pic.PointToScreen(New Point(50, 60))
+        Invoke(pic, "OnMouseMove", args)
+        Assert.Equal({321, 241}, Position())
+        Invoke(pic, "OnMouseDown", args)
+        Invoke(pic, "OnMouseMove", args)
+        Assert.Equal({50, 60}, Position())
+        Cursor.Position = pic.PointToScreen(New Point(-10, -10))
+        Invoke(pic, "OnMouseMove", args)
+        Assert.Equal({0, 0}, Position())
+        Cursor.Position = pic.PointToScreen(New Point(700, 500))
+        Invoke(pic, "OnMouseUp", args)
+        Assert.Equal({637, 477}, Position())
+    End Sub
+
+    <Fact>
     Public Sub AboutShowsTheProgramInfo()
-        Member(DefaultForm("Form2"), "btnSelect").PerformClick()
-        Member(form, "Timer1").Enabled = False
-        Member(form, "AboutToolStripMenuItem").PerformClick()
+        StartPreview()
+        Click("AboutToolStripMenuItem")
 
         Dim about = DefaultForm("AboutBox1")
         Assert.True(about.Visible)

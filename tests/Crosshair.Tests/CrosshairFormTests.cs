@@ -66,6 +66,26 @@ namespace Crosshair.Tests
         private static string MenuText(CrosshairForm form) =>
             Field<MenuItem>(Field<CrosshairMainMenu>(form, "_Menu"), "menuItem2_color").TextOfDescription;
 
+        private static System.Drawing.Point CentreOn(Screen screen, Form form) =>
+            new System.Drawing.Point(screen.Bounds.Left + screen.Bounds.Width / 2 - form.Width / 2,
+                                     screen.Bounds.Top + screen.Bounds.Height / 2 - form.Height / 2);
+
+        private static int Run(string program, string arguments)
+        {
+            using var process = Process.Start(new ProcessStartInfo(program, arguments) { UseShellExecute = false })!;
+            process.WaitForExit();
+            return process.ExitCode;
+        }
+
+        // Holds a key long enough for the keyboard stand-in's 30 ms poll to see it.
+        private static void Press(string key)
+        {
+            Run("xdotool", "keydown " + key);
+            Thread.Sleep(300);
+            Run("xdotool", "keyup " + key);
+            Thread.Sleep(300);
+        }
+
         [Fact]
         public void FirstRunWizardStoresTheLanguageAndTheFlagAndSkipsTheAd()
         {
@@ -228,6 +248,71 @@ namespace Crosshair.Tests
             form.gHook_KeyDown(this, new KeyEventArgs(Keys.F2));
             form.gHook_KeyDown(this, new KeyEventArgs(Keys.Z));
             Assert.Same(bitmaps[1][1], form.BlendedBackground);
+        }
+
+        [Fact]
+        public void F4SettingsMenuLetsTheArrowsMoveTheCrosshairAndRResetIt()
+        {
+            var form = StartAfterOnboarding();
+            var centre = CentreOn(Screen.PrimaryScreen, form);
+            var offset = "SCREEN_" + Screen.PrimaryScreen.DeviceName + "_OFFSET_";
+            Assert.Equal(centre, form.Location);
+
+            form.gHook_KeyDown(this, new KeyEventArgs(Keys.F4));
+            Assert.True(Field<CrosshairSettingsMenu>(form, "_MenuExtra").Visible);
+            form.gHook_KeyDown(this, new KeyEventArgs(Keys.Up));
+            form.gHook_KeyDown(this, new KeyEventArgs(Keys.Left));
+            Assert.Equal(new System.Drawing.Point(centre.X - 1, centre.Y - 1), form.Location);
+            Assert.Equal(new[] { "-1", "-1" }, new[] { RegistryHelper.GetValue(offset + "X"), RegistryHelper.GetValue(offset + "Y") });
+
+            form.gHook_KeyDown(this, new KeyEventArgs(Keys.R));
+            Assert.Equal(centre, form.Location);
+            Assert.Equal(new[] { "0", "0" }, new[] { RegistryHelper.GetValue(offset + "X"), RegistryHelper.GetValue(offset + "Y") });
+
+            form.gHook_KeyDown(this, new KeyEventArgs(Keys.F4));
+            Assert.False(Field<CrosshairSettingsMenu>(form, "_MenuExtra").Visible);
+            form.gHook_KeyDown(this, new KeyEventArgs(Keys.Up));
+            Assert.Equal(centre, form.Location);
+            Assert.Equal("0", RegistryHelper.GetValue(offset + "Y"));
+        }
+
+        // On a display of one screen, F7 keeps that screen.
+        [Fact]
+        public void F7CentresTheCrosshairOnTheNextScreen()
+        {
+            var screens = Screen.AllScreens;
+            RegistryHelper.SetValue(RegistryHelper.CurrentScreenName, screens[0].DeviceName);
+            var form = StartAfterOnboarding();
+
+            form.gHook_KeyDown(this, new KeyEventArgs(Keys.F7));
+
+            var next = screens[Math.Min(1, screens.Length - 1)];
+            Assert.Equal(next.DeviceName, RegistryHelper.GetValue(RegistryHelper.CurrentScreenName));
+            Assert.Equal(CentreOn(next, form), form.Location);
+        }
+
+        // F3 ends the process, so the program runs as its own process here, as start.sh a starts it.
+        [Fact]
+        public void F3SavesShapeColourAndSizeAndExits()
+        {
+            RegistryHelper.SetValue(RegistryHelper.OnboardingCompleted, "1");
+            RegistryHelper.SetValue(RegistryHelper.Language, "en-US");
+            RegistryHelper.SetValue("IS_PROSIGHT_INSTALLED", "1");
+            var start = new ProcessStartInfo("mono", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Crosshair.exe")) { UseShellExecute = false };
+            start.EnvironmentVariables["XDG_OPEN_LOG"] = Path.Combine(Path.GetTempPath(), "crosshair-test-links.log");
+            using var program = Process.Start(start)!;
+            for (var i = 0; i < 100 && Run("xdotool", "search --name ^crosshair$") != 0; i++)
+            {
+                Thread.Sleep(100);
+            }
+            Thread.Sleep(1000);
+
+            Press("x");
+            Press("F3");
+
+            Assert.True(program.WaitForExit(10000));
+            Assert.Equal(0, program.ExitCode);
+            Assert.Equal(new[] { "1", "0", "0" }, new[] { "Shape", "Color", "Size" }.Select(RegistryHelper.GetValue));
         }
 
         [Fact]
