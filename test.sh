@@ -9,15 +9,17 @@ if [ -z "$DISPLAY" ]; then
     export DISPLAY=:98
     sleep 1
 fi
-# The tests empty A's registry key: they get a registry of their own, with the Run key Windows has.
-export MONO_REGISTRY_PATH=$(mktemp -d)
-mkdir -p "$MONO_REGISTRY_PATH"/CurrentUser/software/microsoft/windows/currentversion/run
+# The tests empty A's registry key: Mono keeps the user's registry in $HOME/.mono, so the test host
+# gets a home of its own, with the Run key Windows has (dotnet keeps the real one for its packages).
+tests_home=$(mktemp -d)
+mkdir -p "$tests_home"/.mono/registry/CurrentUser/software/microsoft/windows/currentversion/run
+echo "<RunSettings><RunConfiguration><EnvironmentVariables><HOME>$tests_home</HOME></EnvironmentVariables></RunConfiguration></RunSettings>" >"$tests_home/test.runsettings"
 gcc -shared -fPIC -o stubs/libavicap32.so stubs/avicap32.c || exit 1
 gcc -shared -fPIC -o stubs/libshellexec.so stubs/shellexec.c -ldl || exit 1
 export LD_LIBRARY_PATH="$PWD/stubs" LD_PRELOAD="$PWD/stubs/libshellexec.so" PATH="$PWD/stubs:$PATH"
 passed=0 failed=0 status=0
 for project in tests/Crosshair.Tests tests/App.Tests; do
-    output=$(dotnet test "$project" 2>&1)
+    output=$(dotnet test "$project" --settings "$tests_home/test.runsettings" 2>&1)
     code=$?
     echo "$output"
     line=$(echo "$output" | grep -E '(Passed|Failed)! +- Failed:' | tail -1)
