@@ -10,9 +10,8 @@ if [ -z "$DISPLAY" ]; then
     sleep 1
 fi
 # The tests empty A's registry key: Mono keeps the user's registry in $HOME/.mono, so the test host
-# gets a home of its own, with the Run key Windows has (dotnet keeps the real one for its packages).
+# gets a home of its own (dotnet keeps the real one for its packages). Each test makes the Run key.
 tests_home=$(mktemp -d)
-mkdir -p "$tests_home"/.mono/registry/CurrentUser/software/microsoft/windows/currentversion/run
 echo "<RunSettings><RunConfiguration><EnvironmentVariables><HOME>$tests_home</HOME></EnvironmentVariables></RunConfiguration></RunSettings>" >"$tests_home/test.runsettings"
 gcc -shared -fPIC -o stubs/libavicap32.so stubs/avicap32.c || exit 1
 gcc -shared -fPIC -o stubs/libshellexec.so stubs/shellexec.c -ldl || exit 1
