@@ -189,6 +189,7 @@ Public Class Form1
         SendMessage(hHwnd, WM_CAP_DRIVER_DISCONNECT, iDevice, 0)
         ' close window 
         DestroyWindow(hHwnd)
+        Timer1.Enabled = False
     End Sub
 
     Private Sub btnStop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -217,6 +218,7 @@ Public Class Form1
         d = Clipboard.GetDataObject
         If d.GetDataPresent(GetType(System.Drawing.Bitmap)) Then
             oImage = d.GetData(GetType(System.Drawing.Bitmap))
+            If Me.picNormal.Image IsNot Nothing Then Me.picNormal.Image.Dispose()
             Me.picNormal.Image = oImage
             'Zoom
             w = picNormal.Width / 100 * zoomPercent
@@ -235,6 +237,7 @@ Public Class Form1
             gfx.InterpolationMode = Drawing.Drawing2D.InterpolationMode.HighQualityBicubic
             gfx.DrawImage(oImage, x, y, w, h)
             gfx.Dispose()
+            If Me.picZoom.Image IsNot Nothing Then Me.picZoom.Image.Dispose()
             Me.picZoom.Image = oStream
             ' Each call draws on a copy of the image just assigned, so both images must be set
             ' before these calls. The zoom view is built from the unmarked frame, and its mark is
@@ -297,9 +300,13 @@ Public Class Form1
             gfx.DrawRectangle(mypen, ovale_x, ovale_y, ovale_S2, oval_y)  'Rect
         End If
         gfx.Dispose()
+        mypen.Dispose()
+        mybrush.Dispose()
         If picName = "normal" Then
+            Me.picNormal.Image.Dispose()
             Me.picNormal.Image = oBMP
         Else
+            Me.picZoom.Image.Dispose()
             Me.picZoom.Image = oBMP
         End If
         Return True
@@ -486,7 +493,7 @@ Public Class Form1
     End Sub
 
     Private Sub XMLReader(ByVal fileName As String)
-        Dim reader As XmlTextReader = New XmlTextReader(fileName)
+        Using reader As XmlTextReader = New XmlTextReader(fileName)
         ' With no resolver, DTDs and external entities referenced by the file are not fetched.
         reader.XmlResolver = Nothing
         ' Inhalt in der XML lesen
@@ -549,6 +556,7 @@ Public Class Form1
             End While
             .Close()
         End With
+        End Using
         ' The TrackBar ranges are Size 10–150, Height 1–100, Thickness 1–10 and Zoom 100–500. A
         ' value outside its range throws here, after the fields above have already changed.
         ' Position values are not range-checked on load.

@@ -82,10 +82,11 @@ Public Class Form1Tests
         Assert.True(Member(form, "StopToolStripMenuItem").Enabled)
         Assert.True(Member(form, "ScreenshotToolStripMenuItem").Enabled)
         Assert.False(Member(form, "StartToolStripMenuItem").Enabled)
-        Member(form, "Timer1").Enabled = False
+        Assert.True(Member(form, "Timer1").Enabled)
 
         Member(form, "StopToolStripMenuItem").PerformClick()
 
+        Assert.False(Member(form, "Timer1").Enabled)
         Assert.False(Member(form, "StopToolStripMenuItem").Enabled)
         Assert.False(Member(form, "ScreenshotToolStripMenuItem").Enabled)
         Assert.True(Member(form, "StartToolStripMenuItem").Enabled)
@@ -152,7 +153,8 @@ Public Class Form1Tests
         Dim frame As New Bitmap(640, 480)
         Graphics.FromImage(frame).Clear(Color.White)
         Member(form, "picNormal").Image = frame
-        Member(form, "picZoom").Image = New Bitmap(frame)
+        Dim zoomFrame As New Bitmap(frame)
+        Member(form, "picZoom").Image = zoomFrame
 
         Invoke(form, "DrawCrosshair", "normal")
         Invoke(form, "DrawCrosshair", "zoom")
@@ -163,6 +165,10 @@ Public Class Form1Tests
         Dim marked = {Color.Blue.ToArgb(), Color.Blue.ToArgb(), Color.Blue.ToArgb(), Color.White.ToArgb()}
         Assert.Equal(marked, {picture.GetPixel(81, 200), picture.GetPixel(100, 181), picture.GetPixel(84, 184), picture.GetPixel(92, 192)}.Select(Function(c) c.ToArgb()).ToArray())
         Assert.Equal(marked, {zoom.GetPixel(41, 100), zoom.GetPixel(100, 41), zoom.GetPixel(52, 52), zoom.GetPixel(84, 184)}.Select(Function(c) c.ToArgb()).ToArray())
+        ' The frames that the marked copies replace are released.
+        For Each replaced In {frame, zoomFrame}
+            Assert.Throws(Of ArgumentException)(Function() replaced.Width)
+        Next
     End Sub
 
     <Fact>
