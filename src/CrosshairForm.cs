@@ -364,7 +364,7 @@ namespace Crosshair
         private void PotentiallyDisplayLanguageSelectorAsDialog()
         {
             var language = LocalizationHelper.GetSelectedLanguage();
-            var key = Registry.CurrentUser.OpenSubKey("CrosshairV2");
+            using var key = Registry.CurrentUser.OpenSubKey("CrosshairV2");
 
             // The selector is offered only when the CrosshairV2 key is missing or has no subkeys
             // and no language is saved.
@@ -373,7 +373,7 @@ namespace Crosshair
                 if (language == null)
                 {
                     //Show language selector
-                    LanguageSelector languageSelector =
+                    using LanguageSelector languageSelector =
                         new LanguageSelector();
                     languageSelector.ShowDialog();
 
@@ -745,6 +745,7 @@ namespace Crosshair
                         pauseWork = true;
                         _Menu.CollapseMenu();
                         CrosshairMenuBase.ShowMenu(_MenuExtra);
+                        _MenuExtra.OnBackClick -= _MenuExtra_OnBackClick;
                         _MenuExtra.OnBackClick += _MenuExtra_OnBackClick;
                     }
                     //If Setting menu if Visible - switching to Main Menu

@@ -80,8 +80,8 @@ namespace Crosshair
                 menuItem5_exit.TextOfDescription = rm.GetString("Exit Crosshair");
                 menuItem6_settings.TextOfDescription = rm.GetString("Settings");
                 menuItem7_getcrosshairx.TextOfDescription = rm.GetString("TRY CROSSHAIR X 2");
-                this.UpdatePositionAndSize();
             }
+            this.UpdatePositionAndSize();
         }
 
         protected override void Dispose(bool disposing)

@@ -89,7 +89,7 @@ namespace Crosshair
 
         public void ShowLanguageSelector()
         {
-            LanguageSelector languageSelectorForm = new LanguageSelector();
+            using LanguageSelector languageSelectorForm = new LanguageSelector();
             languageSelectorForm.TopMost = true;
             languageSelectorForm.Owner = this;
             // ShowDialog blocks until the picker closes, so the relabel below runs only after the
