@@ -26,26 +26,26 @@ namespace Crosshair
     public class CrosshairForm : AlphaForms.AlphaForm
     {
         /// <summary>
-        /// Outer index is the shape (six lists filled by GetColors) and inner index is the colour
-        /// (seven bitmaps per shape, in the order green, red, cyan, pink, yellow, white, blue).
+        /// Outer index is the shape (six lists filled by LoadCrosshairImages) and inner index is the
+        /// colour (seven bitmaps per shape, in the order green, red, cyan, pink, yellow, white, blue).
         /// </summary>
-        private List<List<Bitmap>> _CrosshairColor;
+        private List<List<Bitmap>> _CrosshairImages;
 
         /// <summary>
         /// Colour index into an inner list, valid from 0 to 6; the Z key wraps it back to 0 after
         /// 6.
         /// </summary>
-        private int _CurrentRealColor = 0;
+        private int _CurrentColor = 0;
         /// <summary>
         /// Shape index into the outer list, valid from 0 to 5; the X key wraps it back to 0 past
         /// the last list.
         /// </summary>
-        private int _CurrentCrosshairColor = 0;
+        private int _CurrentShape = 0;
         /// <summary>
         /// Size step, valid from 0 to 4, indexing both size tables; a saved value outside that
         /// range makes the table lookup throw.
         /// </summary>
-        private int _CurrentStyle = 0;
+        private int _CurrentSize = 0;
         /// <summary>
         /// True while the main menu is open; the shape, colour, size, exit, settings, language and
         /// ad hotkeys only act while it is true.
@@ -100,10 +100,9 @@ namespace Crosshair
         /// </summary>
         private bool _onboardingJustCompleted;
         /// <summary>
-        /// Compared with the shape index rather than a colour: a value of 5 selects the last shape
-        /// and its smaller size table.
+        /// The last shape, whose dot images take the smaller size table.
         /// </summary>
-        private const int CROSSHAIR_COLOR_COUNT = 5;
+        private const int CIRCLE_SHAPE_INDEX = 5;
 
         protected override bool ShowWithoutActivation
         {
@@ -159,9 +158,9 @@ namespace Crosshair
         private void UpdateCrosshairSize() {
             // Example: shape 5 with size step 2 gives 6 by 6, while shape 3 with size step 2 gives
             // 26 by 26.
-            System.Drawing.Size size = _CurrentCrosshairColor == CROSSHAIR_COLOR_COUNT ? 
-                                CircleCrosshairSizes[_CurrentStyle] : 
-                                DefaultSizes[_CurrentStyle];
+            System.Drawing.Size size = _CurrentShape == CIRCLE_SHAPE_INDEX ? 
+                                CircleCrosshairSizes[_CurrentSize] : 
+                                DefaultSizes[_CurrentSize];
             this.MinimumSize = size;
             this.MaximumSize = size;
             this.Size = size;
@@ -187,14 +186,14 @@ namespace Crosshair
         {
             try
             {
-                _CrosshairColor = new List<List<Bitmap>>();
-                // Six lists, one per shape; GetColors relies on all six existing before it adds
-                // the bitmaps.
+                _CrosshairImages = new List<List<Bitmap>>();
+                // Six lists, one per shape; LoadCrosshairImages relies on all six existing before it
+                // adds the bitmaps.
                 for (int i = 0; i < 6; i++)
                 {
-                    _CrosshairColor.Add(new List<Bitmap>());
+                    _CrosshairImages.Add(new List<Bitmap>());
                 }
-                GetColors();
+                LoadCrosshairImages();
                 // CreateSubKey opens the key or creates it if absent, so on a first run all three
                 // values are missing and the indexes stay at 0.
                 RegistryKey evkey = Registry.CurrentUser.CreateSubKey("CrosshairV2");
@@ -202,17 +201,17 @@ namespace Crosshair
                 // keeps the default index.
                 if (evkey != null && evkey.GetValue("Shape") != null && !Equals("", (evkey.GetValue("Shape") as string)))
                 {
-                    _CurrentCrosshairColor = int.Parse((evkey.GetValue("Shape") as string));
+                    _CurrentShape = int.Parse((evkey.GetValue("Shape") as string));
                 }
 
                 if (evkey != null && evkey.GetValue("Color") != null && !Equals("", (evkey.GetValue("Color") as string)))
                 {
-                    _CurrentRealColor = int.Parse((evkey.GetValue("Color") as string));
+                    _CurrentColor = int.Parse((evkey.GetValue("Color") as string));
                 }
 
                 if (evkey != null && evkey.GetValue("Size") != null && !Equals("", (evkey.GetValue("Size") as string)))
                 {
-                    _CurrentStyle = int.Parse((evkey.GetValue("Size") as string));
+                    _CurrentSize = int.Parse((evkey.GetValue("Size") as string));
                 }
 
                 // Closed before any sizing so the handle is not held for the lifetime of the loop
@@ -224,7 +223,7 @@ namespace Crosshair
                 UpdateCrosshairSize();
                 
                 //background init
-                BlendedBackground = new Bitmap(_CrosshairColor[_CurrentCrosshairColor][_CurrentRealColor]);
+                BlendedBackground = new Bitmap(_CrosshairImages[_CurrentShape][_CurrentColor]);
                 //background init done
                 
                 //photo init
@@ -584,56 +583,56 @@ namespace Crosshair
         /// the same colour for every shape; if a resource fails to load, the lists stay partly
         /// filled and the exception is swallowed.
         /// </summary>
-        private void GetColors() {
+        private void LoadCrosshairImages() {
             try
             {
-                _CrosshairColor[0].Add(Resources._2green);
-                _CrosshairColor[0].Add(Resources._2red);
-                _CrosshairColor[0].Add(Resources._2cyan);
-                _CrosshairColor[0].Add(Resources._2pink);
-                _CrosshairColor[0].Add(Resources._2yellow);
-                _CrosshairColor[0].Add(Resources._2white);
-                _CrosshairColor[0].Add(Resources._2blue);
+                _CrosshairImages[0].Add(Resources._2green);
+                _CrosshairImages[0].Add(Resources._2red);
+                _CrosshairImages[0].Add(Resources._2cyan);
+                _CrosshairImages[0].Add(Resources._2pink);
+                _CrosshairImages[0].Add(Resources._2yellow);
+                _CrosshairImages[0].Add(Resources._2white);
+                _CrosshairImages[0].Add(Resources._2blue);
 
-                _CrosshairColor[1].Add(Resources._3green);
-                _CrosshairColor[1].Add(Resources._3red);
-                _CrosshairColor[1].Add(Resources._3cyan);
-                _CrosshairColor[1].Add(Resources._3pink);
-                _CrosshairColor[1].Add(Resources._3yellow);
-                _CrosshairColor[1].Add(Resources._3white);
-                _CrosshairColor[1].Add(Resources._3blue);
+                _CrosshairImages[1].Add(Resources._3green);
+                _CrosshairImages[1].Add(Resources._3red);
+                _CrosshairImages[1].Add(Resources._3cyan);
+                _CrosshairImages[1].Add(Resources._3pink);
+                _CrosshairImages[1].Add(Resources._3yellow);
+                _CrosshairImages[1].Add(Resources._3white);
+                _CrosshairImages[1].Add(Resources._3blue);
 
-                _CrosshairColor[2].Add(Resources._4green);
-                _CrosshairColor[2].Add(Resources._4red);
-                _CrosshairColor[2].Add(Resources._4cyan);
-                _CrosshairColor[2].Add(Resources._4pink);
-                _CrosshairColor[2].Add(Resources._4yellow);
-                _CrosshairColor[2].Add(Resources._4white);
-                _CrosshairColor[2].Add(Resources._4blue);
+                _CrosshairImages[2].Add(Resources._4green);
+                _CrosshairImages[2].Add(Resources._4red);
+                _CrosshairImages[2].Add(Resources._4cyan);
+                _CrosshairImages[2].Add(Resources._4pink);
+                _CrosshairImages[2].Add(Resources._4yellow);
+                _CrosshairImages[2].Add(Resources._4white);
+                _CrosshairImages[2].Add(Resources._4blue);
 
-                _CrosshairColor[3].Add(Resources._7green);
-                _CrosshairColor[3].Add(Resources._7red);
-                _CrosshairColor[3].Add(Resources._7cyan);
-                _CrosshairColor[3].Add(Resources._7pink);
-                _CrosshairColor[3].Add(Resources._7yellow);
-                _CrosshairColor[3].Add(Resources._7white);
-                _CrosshairColor[3].Add(Resources._7blue);
+                _CrosshairImages[3].Add(Resources._7green);
+                _CrosshairImages[3].Add(Resources._7red);
+                _CrosshairImages[3].Add(Resources._7cyan);
+                _CrosshairImages[3].Add(Resources._7pink);
+                _CrosshairImages[3].Add(Resources._7yellow);
+                _CrosshairImages[3].Add(Resources._7white);
+                _CrosshairImages[3].Add(Resources._7blue);
 
-                _CrosshairColor[4].Add(Resources._crossgreen);
-                _CrosshairColor[4].Add(Resources._crossred);
-                _CrosshairColor[4].Add(Resources._crosscyan);
-                _CrosshairColor[4].Add(Resources._crosspink);
-                _CrosshairColor[4].Add(Resources._crossyellow);
-                _CrosshairColor[4].Add(Resources._crosswhite);
-                _CrosshairColor[4].Add(Resources._crossblue);
+                _CrosshairImages[4].Add(Resources._crossgreen);
+                _CrosshairImages[4].Add(Resources._crossred);
+                _CrosshairImages[4].Add(Resources._crosscyan);
+                _CrosshairImages[4].Add(Resources._crosspink);
+                _CrosshairImages[4].Add(Resources._crossyellow);
+                _CrosshairImages[4].Add(Resources._crosswhite);
+                _CrosshairImages[4].Add(Resources._crossblue);
 
-                _CrosshairColor[5].Add(Resources._dotgreen);
-                _CrosshairColor[5].Add(Resources._dotred);
-                _CrosshairColor[5].Add(Resources._dotcyan);
-                _CrosshairColor[5].Add(Resources._dotpink);
-                _CrosshairColor[5].Add(Resources._dotyellow);
-                _CrosshairColor[5].Add(Resources._dotwhite);
-                _CrosshairColor[5].Add(Resources._dotblue);
+                _CrosshairImages[5].Add(Resources._dotgreen);
+                _CrosshairImages[5].Add(Resources._dotred);
+                _CrosshairImages[5].Add(Resources._dotcyan);
+                _CrosshairImages[5].Add(Resources._dotpink);
+                _CrosshairImages[5].Add(Resources._dotyellow);
+                _CrosshairImages[5].Add(Resources._dotwhite);
+                _CrosshairImages[5].Add(Resources._dotblue);
             }
             catch(Exception) {
                 
@@ -674,33 +673,33 @@ namespace Crosshair
                 {
                     // Example: with six shape lists, index 5 plus one is 6, which is past Count -
                     // 1, so it wraps to 0.
-                    _CurrentCrosshairColor++;
-                    if (_CurrentCrosshairColor > _CrosshairColor.Count - 1 && _MenuState)
+                    _CurrentShape++;
+                    if (_CurrentShape > _CrosshairImages.Count - 1 && _MenuState)
                     {
-                        _CurrentCrosshairColor = 0;
+                        _CurrentShape = 0;
                     }
                     // Size must change before Center, because the centre position is computed from
                     // the new width and height.
                     UpdateCrosshairSize();
                     Center();
-                    BlendedBackground = _CrosshairColor[_CurrentCrosshairColor][_CurrentRealColor];
+                    BlendedBackground = _CrosshairImages[_CurrentShape][_CurrentColor];
                 }
                 else if (e.KeyCode == Keys.C && _MenuState)
                 {
                     // Five size steps, so 4 wraps to 0.
-                    _CurrentStyle = (_CurrentStyle + 1) % 5;
+                    _CurrentSize = (_CurrentSize + 1) % 5;
                     UpdateCrosshairSize();
                     Center();
                 }
                 else if (e.KeyCode == Keys.Z && _MenuState)
                 {
-                    _CurrentRealColor++;
+                    _CurrentColor++;
                     // Seven colours, 0 to 6, so 7 wraps to 0.
-                    if (_CurrentRealColor > 6 && _MenuState)
+                    if (_CurrentColor > 6 && _MenuState)
                     {
-                        _CurrentRealColor = 0;
+                        _CurrentColor = 0;
                     }
-                    BlendedBackground =  _CrosshairColor[_CurrentCrosshairColor][_CurrentRealColor];
+                    BlendedBackground =  _CrosshairImages[_CurrentShape][_CurrentColor];
 
                 }
                 else if (e.KeyCode == Keys.F2)
@@ -728,9 +727,9 @@ namespace Crosshair
                     RegistryKey key = Registry.CurrentUser.CreateSubKey("CrosshairV2");
                     // Saved as strings, the form InitializeSettings parses back with int.Parse on
                     // the next start.
-                    key.SetValue("Shape", _CurrentCrosshairColor.ToString() ?? string.Empty);
-                    key.SetValue("Color", _CurrentRealColor.ToString() ?? string.Empty);
-                    key.SetValue("Size", _CurrentStyle.ToString() ?? string.Empty);
+                    key.SetValue("Shape", _CurrentShape.ToString() ?? string.Empty);
+                    key.SetValue("Color", _CurrentColor.ToString() ?? string.Empty);
+                    key.SetValue("Size", _CurrentSize.ToString() ?? string.Empty);
                     key.Close();
                     exit();
                 }
@@ -819,37 +818,37 @@ namespace Crosshair
         private void SetTransparency() {
             // Each colour index gets a key colour used as both background and transparency key, so
             // those pixels are not drawn; an index outside 0 to 6 leaves both unchanged.
-            if (_CurrentRealColor == 0)
+            if (_CurrentColor == 0)
             {
                 TransparencyKey = Color.DarkGreen;
                 BackColor = Color.DarkGreen;
             }
-            else if (_CurrentRealColor == 1)
+            else if (_CurrentColor == 1)
             {
                 TransparencyKey = Color.Orange;
                 BackColor = Color.Orange;
             }
-            else if (_CurrentRealColor == 2)
+            else if (_CurrentColor == 2)
             {
                 TransparencyKey = Color.Cyan;
                 BackColor = Color.Cyan;
             }
-            else if (_CurrentRealColor == 3)
+            else if (_CurrentColor == 3)
             {
                 TransparencyKey = Color.Magenta;
                 BackColor = Color.Magenta;
             }
-            else if (_CurrentRealColor == 4)
+            else if (_CurrentColor == 4)
             {
                 TransparencyKey = Color.Yellow;
                 BackColor = Color.Yellow;
             }
-            else if (_CurrentRealColor == 5)
+            else if (_CurrentColor == 5)
             {
                 TransparencyKey = Color.White;
                 BackColor = Color.White;
             }
-            else if (_CurrentRealColor == 6)
+            else if (_CurrentColor == 6)
             {
                 TransparencyKey = Color.Blue;
                 BackColor = Color.Blue;

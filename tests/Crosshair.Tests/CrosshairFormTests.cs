@@ -237,7 +237,7 @@ namespace Crosshair.Tests
         public void ShapeColourAndSizeKeysActOnlyWhileTheMenuIsOpen()
         {
             var form = StartAfterOnboarding();
-            var bitmaps = Field<List<List<System.Drawing.Bitmap>>>(form, "_CrosshairColor");
+            var bitmaps = Field<List<List<System.Drawing.Bitmap>>>(form, "_CrosshairImages");
 
             form.gHook_KeyDown(this, new KeyEventArgs(Keys.X));
             form.gHook_KeyDown(this, new KeyEventArgs(Keys.Z));
