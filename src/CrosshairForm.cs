@@ -178,7 +178,7 @@ namespace Crosshair
 
         /// <summary>
         /// Called from the constructor without awaiting: everything up to the first Task.Delay in
-        /// WaitForItToWork, including one Show and one centring, runs before the constructor
+        /// KeepCrosshairOnTop, including one Show and one centring, runs before the constructor
         /// returns. Any exception on the way, such as a non-numeric or out-of-range saved index,
         /// silently ends initialization at that point.
         /// </summary>
@@ -196,27 +196,27 @@ namespace Crosshair
                 LoadCrosshairImages();
                 // CreateSubKey opens the key or creates it if absent, so on a first run all three
                 // values are missing and the indexes stay at 0.
-                RegistryKey evkey = Registry.CurrentUser.CreateSubKey("CrosshairV2");
+                RegistryKey key = Registry.CurrentUser.CreateSubKey("CrosshairV2");
                 // The values are stored as strings by the F3 handler; a missing or empty value
                 // keeps the default index.
-                if (evkey != null && evkey.GetValue("Shape") != null && !Equals("", (evkey.GetValue("Shape") as string)))
+                if (key != null && key.GetValue("Shape") != null && !Equals("", (key.GetValue("Shape") as string)))
                 {
-                    _CurrentShape = int.Parse((evkey.GetValue("Shape") as string));
+                    _CurrentShape = int.Parse((key.GetValue("Shape") as string));
                 }
 
-                if (evkey != null && evkey.GetValue("Color") != null && !Equals("", (evkey.GetValue("Color") as string)))
+                if (key != null && key.GetValue("Color") != null && !Equals("", (key.GetValue("Color") as string)))
                 {
-                    _CurrentColor = int.Parse((evkey.GetValue("Color") as string));
+                    _CurrentColor = int.Parse((key.GetValue("Color") as string));
                 }
 
-                if (evkey != null && evkey.GetValue("Size") != null && !Equals("", (evkey.GetValue("Size") as string)))
+                if (key != null && key.GetValue("Size") != null && !Equals("", (key.GetValue("Size") as string)))
                 {
-                    _CurrentSize = int.Parse((evkey.GetValue("Size") as string));
+                    _CurrentSize = int.Parse((key.GetValue("Size") as string));
                 }
 
                 // Closed before any sizing so the handle is not held for the lifetime of the loop
                 // below.
-                evkey.Close();
+                key.Close();
 
                 // Must follow the registry reads because the size depends on both the saved shape
                 // and the saved size step.
@@ -278,7 +278,7 @@ namespace Crosshair
                 gHook.hook();
 
                 // The loop never ends, so this await never resumes the method.
-                await WaitForItToWork();
+                await KeepCrosshairOnTop();
             }
             catch (Exception)
             {
@@ -551,7 +551,7 @@ namespace Crosshair
         /// top-most, shows it again and raises the main menu. The Task.Delay await is what lets key
         /// handling and painting run between passes.
         /// </summary>
-        async Task<bool> WaitForItToWork()
+        async Task<bool> KeepCrosshairOnTop()
         {
             //We will do something for infinity
             while (true)
@@ -727,9 +727,9 @@ namespace Crosshair
                     RegistryKey key = Registry.CurrentUser.CreateSubKey("CrosshairV2");
                     // Saved as strings, the form InitializeSettings parses back with int.Parse on
                     // the next start.
-                    key.SetValue("Shape", _CurrentShape.ToString() ?? string.Empty);
-                    key.SetValue("Color", _CurrentColor.ToString() ?? string.Empty);
-                    key.SetValue("Size", _CurrentSize.ToString() ?? string.Empty);
+                    key.SetValue("Shape", _CurrentShape.ToString());
+                    key.SetValue("Color", _CurrentColor.ToString());
+                    key.SetValue("Size", _CurrentSize.ToString());
                     key.Close();
                     exit();
                 }
@@ -916,7 +916,7 @@ namespace Crosshair
 
         }
 
-        private void Form1_Load(object sender, EventArgs e) {
+        private void crosshair_Load(object sender, EventArgs e) {
 
             try
             {
@@ -1046,7 +1046,7 @@ namespace Crosshair
             Text = "crosshair";
             TopMost = true;
             base.FormClosed += new System.Windows.Forms.FormClosedEventHandler(crosshair_FormClosed);
-            base.Load += new System.EventHandler(Form1_Load);
+            base.Load += new System.EventHandler(crosshair_Load);
             contextMenuStrip.ResumeLayout(false);
             ResumeLayout(false);
         }

@@ -12,11 +12,11 @@ namespace Crosshair.Helpers
             // adCount 2 becomes 5, and with adCount 3 becomes 0.
             if (adCount < 3)
             {
-                RegistryHelper.SetValue(RegistryHelper.ProsightAdCounter, (value + 1).ToString() ?? "");
+                RegistryHelper.SetValue(RegistryHelper.ProsightAdCounter, (value + 1).ToString());
             }
             else
             {
-                RegistryHelper.SetValue(RegistryHelper.ProsightAdCounter, 0.ToString() ?? "");
+                RegistryHelper.SetValue(RegistryHelper.ProsightAdCounter, "0");
             }
         }
 

@@ -16,7 +16,7 @@ namespace Crosshair.Helpers
             if (DateTime.Now - lastUpdated > TimeSpan.FromDays(1))
             {
                 var index = GetCurrentIndex();
-                var newIndex = (index + 1).ToString() ?? "";
+                var newIndex = (index + 1).ToString();
                 // GetCurrentIndex already limits the index to 0..8, so 8 wraps to 0 and 3 becomes
                 // 4.
                 if (index >= maxIndex)
