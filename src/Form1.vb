@@ -560,13 +560,13 @@ Public Class Form1
         ' The TrackBar ranges are Size 10–150, Height 1–100, Thickness 1–10 and Zoom 100–500. A
         ' value outside its range throws here, after the fields above have already changed.
         ' Position values are not range-checked on load.
-        Me.TrackBar1.Value = CInt(Me.cur_s)
+        Me.TrackBar1.Value = Me.cur_s
         Me.labSize.Text = Me.cur_s & "px"
-        Me.TrackBar2.Value = CInt(Me.cur_e)
+        Me.TrackBar2.Value = Me.cur_e
         Me.labHeight.Text = Me.cur_e & "%"
-        Me.TrackBar4.Value = CInt(Me.cur_w)
+        Me.TrackBar4.Value = Me.cur_w
         Me.labThick.Text = Me.cur_w & "px"
-        Me.TrackBar3.Value = CInt(Me.zoomPercent)
+        Me.TrackBar3.Value = Me.zoomPercent
         Me.ZoomBox.Text = "Zoom " & Me.zoomPercent & "%"
     End Sub
 
