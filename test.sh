@@ -27,5 +27,6 @@ for project in tests/Crosshair.Tests tests/App.Tests; do
     passed=$((passed + $(echo "$line" | sed -E 's/.*Passed: +([0-9]+).*/\1/')))
     [ $code -eq 0 ] || status=1
 done
+rm -rf "$tests_home"
 echo "$passed passed, $failed failed"
 exit $status
